@@ -25,7 +25,7 @@ Class LICFile
                     End If
                 Case "DKF"
                     sBINFile = IO.Directory.GetCurrentDirectory() & "\BIN\DKF.txt"
-                    sLICFile = IO.Directory.GetCurrentDirectory() & "\BIN\DKF"
+                    sLICFile = IO.Path.GetTempPath() & "DKF"
                     If Not FSO.FileExists(sLICFile) Then
                         sBINFileExists = "True"
                     End If
