@@ -50,11 +50,11 @@ For Each sPath In dFiles.Keys
     If dDays(sDay) >= iThreshold Then sTarget = FolderIn(sTarget, sDay & " Event")
     If bRename Then
         sExt = LCase(fso.GetExtensionName(sPath))
-        iNumber = 1
-        Do While fso.FileExists(fso.BuildPath(sTarget, sDay & "_" & Right("00" & iNumber, 3) & "." & sExt))
+        iNumber = 0
+        Do
             iNumber = iNumber + 1
-        Loop
-        sName = sDay & "_" & Right("00" & iNumber, 3) & "." & sExt
+            sName = sDay & "_" & Right("00" & iNumber, 3) & "." & sExt
+        Loop While fso.FileExists(fso.BuildPath(sTarget, sName))
     Else
         sName = fso.GetFileName(sPath)
     End If
