@@ -1,7 +1,7 @@
 Public Class FindOSInfo
 
-    ' The running system's version string ("6.1.7601", "10.0.19045") and its full name, from which
-    ' Form1 derives the bitness.
+    ' The running system's version string ("6.1.7601", "10.0.19045") and its full name with its
+    ' architecture ("Microsoft Windows 7 Professional 64-bit"), from which Form1 derives the bitness.
     Public ReadOnly Property OSVersion() As String
         Get
             Return My.Computer.Info.OSVersion
@@ -10,7 +10,7 @@ Public Class FindOSInfo
 
     Public ReadOnly Property OSName() As String
         Get
-            Return My.Computer.Info.OSFullName
+            Return My.Computer.Info.OSFullName & If(Environment.Is64BitOperatingSystem, " 64-bit", " 32-bit")
         End Get
     End Property
 

@@ -29,14 +29,14 @@ Public Class Form1
 
         ' The first three characters of the version are read, so "6.1" gives 6.1 and "10.0" gives
         ' 10.
-        intOSVersion = (CDbl(Mid(osInfo.OSVersion, 1, 3)))
+        intOSVersion = (Val(Mid(osInfo.OSVersion, 1, 3)))
         intOSName = (InStr(osInfo.OSName, "64"))
 
-        If (intOSVersion = 5.2 And intOSName > 0) Or intOSVersion >= 6 Then
+        If (intOSVersion = 5.2 Or intOSVersion >= 6) And intOSName > 0 Then
 
             strOSBitversion = "64bit"
 
-        ElseIf (intOSVersion >= 5 And intOSVersion < 6) Then
+        ElseIf intOSVersion >= 5 Then
 
             strOSBitversion = "32bit"
 
@@ -147,6 +147,7 @@ Public Class Form1
 
                     MsgBox("Unable to read or execute nizer.dll (niZER 3305)")
                     Me.Close()
+                    Exit Sub
                 End Try
 
                 ' Quotes are stripped so each value stays a single quoted argument. The script

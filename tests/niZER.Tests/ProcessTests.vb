@@ -54,6 +54,20 @@ Public Class ProcessTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UnreadableNizerDllStopsTheRunWithoutStampingIt()
+        Using s As New Scratch
+            File.WriteAllText(Path.Combine(s.Folder, "bin", "nizer.dll"), "not encrypted")
+            Call New LICFile().GenerateLIC("TRIAL1", Scratch.Passcode)
+            Dim form = s.Start()
+            form.TextBox1.Text = s.Folder
+            s.ClosingMessageBoxes(AddressOf form.Button1.PerformClick)
+
+            Assert.Equal("Unable to read or execute nizer.dll (niZER 3305)", s.Messages.Last())
+            Assert.False(File.Exists(Scratch.DKF))
+        End Using
+    End Sub
+
     ' The script as the form runs it: a trial run takes 20 files at most, and renamed files are
     ' numbered after their day past the names already taken.
     <Fact>
