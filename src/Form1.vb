@@ -1,13 +1,13 @@
 Imports System.Security.Cryptography
 Imports System.Net
-Imports System.io
+Imports System.IO
 Public Class Form1
 
     Dim osInfo As New FindOSInfo
     Dim oHash As New niZERHash
     Dim lic As New LICFile
 
-    Dim intOSVersion, intOSName, sUser, niZERAppPath, filesys
+    Dim intOSVersion, intOSName, sUser, filesys
 
     Dim TRIAL1key, TRIALkey, HOSTkey, LICkey, DKFexists, DKFdate, strOSBitversion As String
 
@@ -29,8 +29,8 @@ Public Class Form1
 
         ' The first three characters of the version are read, so "6.1" gives 6.1 and "10.0" gives
         ' 10.
-        intOSVersion = (Val(Mid(osInfo.OSVersion, 1, 3)))
-        intOSName = (InStr(osInfo.OSName, "64"))
+        intOSVersion = Val(Mid(osInfo.OSVersion, 1, 3))
+        intOSName = InStr(osInfo.OSName, "64")
 
         If (intOSVersion = 5.2 Or intOSVersion >= 6) And intOSName > 0 Then
 
@@ -133,15 +133,14 @@ Public Class Form1
                 MsgBox("The specified folder path doesn't exist")
             Else
 
-                Dim decryptKey, cmdLns, encFilename, decFilename As String
+                Dim cmdLns, encFilename, decFilename As String
 
-                decryptKey = niZERPasscode
                 decFilename = Directory.GetCurrentDirectory() & "\bin\007cmdLine.vbs"
                 encFilename = Directory.GetCurrentDirectory() & "\bin\nizer.dll"
 
                 Try
 
-                    DecryptFile(encFilename, decFilename, decryptKey)
+                    DecryptFile(encFilename, decFilename, niZERPasscode)
 
                 Catch ex As Exception
 
